@@ -1,0 +1,6 @@
+Imports GalvaVik.Designer
+' for designer
+
+' for generated
+Namespace Global.GalvaVik
+End Namespace
