@@ -128,8 +128,8 @@ Public MustInherit Class TableGridLayout
 							(StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:FIELDVALUE") OrElse _
 							StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:FIELDLABEL") OrElse _
 							StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:TABLE") OrElse _
-							StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:RECORD"))) OrElse _
-							StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:PANEL") Then
+							StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:RECORD") OrElse _
+							StringUtils.InvariantUCase(rowCtrl.Cell(j).Value).Contains("GEN:PANEL"))) Then
 
 							' A match reached with a span total of 0 yields -1, which is
 							' returned unchanged.
