@@ -189,9 +189,10 @@ Public Class LayoutDefinition
         Dim LayoutInfoType As Type = GetType(LayoutDefinition)
         Dim LayoutSerializer As XmlSerializer = New XmlSerializer(LayoutInfoType)
 
-        Dim LayoutInfoData As StreamReader = New StreamReader(path)
-        Dim Result As LayoutDefinition = CType(LayoutSerializer.Deserialize(LayoutInfoData), LayoutDefinition)
-        LayoutInfoData.Close()
+        Dim Result As LayoutDefinition
+        Using LayoutInfoData As StreamReader = New StreamReader(path)
+            Result = CType(LayoutSerializer.Deserialize(LayoutInfoData), LayoutDefinition)
+        End Using
 
         Return (Result)
     End Function
@@ -204,9 +205,9 @@ Public Class LayoutDefinition
         Dim LayoutInfoType As Type = GetType(LayoutDefinition)
         Dim LayoutSerializer As XmlSerializer = New XmlSerializer(LayoutInfoType)
 
-        Dim LayoutInfoData As StreamWriter = New StreamWriter(path)
-        LayoutSerializer.Serialize(LayoutInfoData, myLayout)
-        LayoutInfoData.Close()
+        Using LayoutInfoData As StreamWriter = New StreamWriter(path)
+            LayoutSerializer.Serialize(LayoutInfoData, myLayout)
+        End Using
 
         Return (True)
     End Function
