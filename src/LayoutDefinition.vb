@@ -52,8 +52,7 @@ Public Class LayoutDefinition
 
 
     Public Function GetXMLstring() As String
-        Dim LayoutInfoType As Type = GetType(LayoutDefinition)
-        Dim LayoutSerializer As XmlSerializer = New XmlSerializer(LayoutInfoType)
+        Dim LayoutSerializer As XmlSerializer = New XmlSerializer(GetType(LayoutDefinition))
 
         Dim myStringWriter As StringWriter = New StringWriter()
         ' A StringWriter reports UTF-16, so the XML declaration in the result names utf-16.
@@ -68,16 +67,14 @@ Public Class LayoutDefinition
     ''' survive, and the result is Nothing if reading the XML back fails.
     ''' </summary>
     Public Function Clone() As LayoutDefinition
-        Dim CloneLayout As New LayoutDefinition()
-        CloneLayout = GetLayoutFromString(Me.GetXMLstring)
-        Return CloneLayout
+        Return GetLayoutFromString(Me.GetXMLstring)
     End Function
 
     'get layout section by name.
     Public Function GetLayoutSection(ByVal sectionName As SectionNameType) As DataLayout
 
         Try
-            If (DirectCast(sectionName, SectionNameType).ToString() Is Nothing) OrElse (DirectCast(sectionName, SectionNameType).ToString().Trim() = "") Then
+            If (sectionName.ToString() Is Nothing) OrElse (sectionName.ToString().Trim() = "") Then
                 Return Nothing
             End If
 
@@ -85,7 +82,7 @@ Public Class LayoutDefinition
                 For Each tmpLayout As DataLayout In Me.Layout
                     ' Matching compares the enum member's name as text with DataLayout.Name,
                     ' case-sensitive. The first match wins, and any exception gives Nothing.
-                    If (tmpLayout.Name = DirectCast(sectionName, SectionNameType).ToString()) Then
+                    If (tmpLayout.Name = sectionName.ToString()) Then
                         Return (tmpLayout)
                     End If
                 Next
@@ -186,8 +183,7 @@ Public Class LayoutDefinition
     ''' an exception to the caller.
     ''' </summary>
     Public Shared Function GetFromXML(ByVal path As String) As LayoutDefinition
-        Dim LayoutInfoType As Type = GetType(LayoutDefinition)
-        Dim LayoutSerializer As XmlSerializer = New XmlSerializer(LayoutInfoType)
+        Dim LayoutSerializer As XmlSerializer = New XmlSerializer(GetType(LayoutDefinition))
 
         Dim Result As LayoutDefinition
         Using LayoutInfoData As StreamReader = New StreamReader(path)
@@ -202,8 +198,7 @@ Public Class LayoutDefinition
     ''' overwritten.
     ''' </summary>
     Public Shared Function SaveToXML(ByVal path As String, ByVal myLayout As LayoutDefinition) As Boolean
-        Dim LayoutInfoType As Type = GetType(LayoutDefinition)
-        Dim LayoutSerializer As XmlSerializer = New XmlSerializer(LayoutInfoType)
+        Dim LayoutSerializer As XmlSerializer = New XmlSerializer(GetType(LayoutDefinition))
 
         Using LayoutInfoData As StreamWriter = New StreamWriter(path)
             LayoutSerializer.Serialize(LayoutInfoData, myLayout)
