@@ -127,20 +127,18 @@ Public MustInherit Class BaseLayout
     Public ReadOnly Property TabsList() As ArrayList
         Get
             ' The list is built on first read and then cached in _tabsList, so the overridable
-            ' FiltersTabPage and ButtonsTabPage are read only once per instance. The literal
-            ' tab names must match the LayoutDefinition constants of the same text, so change
-            ' both together.
+            ' FiltersTabPage and ButtonsTabPage are read only once per instance.
             If _tabsList Is Nothing Then
                 Dim result As New ArrayList()
-                result.Add("Header, Footer && Menu")
-                result.Add("Reports && Forms")
-                result.Add("Charts")
-                result.Add("Fields, Labels, Sums && Counts")
+                result.Add(LayoutDefinition.HeaderFooterMenuPage)
+                result.Add(LayoutDefinition.ReportFormTabPage)
+                result.Add(LayoutDefinition.ChartsTabPage)
+                result.Add(LayoutDefinition.FieldTabPage)
                 ' Subclasses change these two entries by overriding FiltersTabPage or
                 ' ButtonsTabPage. The rest of the list order stays fixed.
                 result.Add(FiltersTabPage)
                 result.Add(ButtonsTabPage)
-                result.Add("ASPX && Other Controls")
+                result.Add(LayoutDefinition.OtherTabPage)
                 _tabsList = result
             End If
             Return _tabsList

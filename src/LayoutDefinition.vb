@@ -256,8 +256,7 @@ Public Class LayoutDefinition
 #End Region
 
     ''' <summary>
-    ''' These tab names must match the literals in BaseLayout.TabsList exactly, including the
-    ''' doubled ampersands.
+    ''' Tab names that BaseLayout.TabsList lists; the doubled ampersands are part of them.
     ''' </summary>
     Public Const FieldTabPage As String = "Fields, Labels, Sums && Counts"
     Public Const ReportFormTabPage As String = "Reports && Forms"

@@ -22,7 +22,7 @@ Public Class SearchAndFilterLayout
 	''' </summary>
 	Protected Overrides ReadOnly Property ButtonsTabPage() As String
 		Get
-			Return "FilterButtons"
+			Return LayoutDefinition.FilterButtonsTabPage
 		End Get
 	End Property
 End Class

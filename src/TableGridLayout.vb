@@ -175,7 +175,7 @@ Public MustInherit Class TableGridLayout
 	''' </summary>
 	Protected Overrides ReadOnly Property FiltersTabPage() As String
 		Get
-			Return "AboveColumnFilters"
+			Return LayoutDefinition.AboveColumnFilterTabPage
 		End Get
 	End Property
 
@@ -184,7 +184,7 @@ Public MustInherit Class TableGridLayout
 	''' </summary>
 	Protected Overrides ReadOnly Property ButtonsTabPage() As String
 		Get
-			Return "RowButtons"
+			Return LayoutDefinition.RowButtonsTabPage
 		End Get
 	End Property
 End Class
